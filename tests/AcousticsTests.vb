@@ -26,8 +26,10 @@ Public Class AcousticsTests
 
     <Fact>
     Public Sub MechelLayerTakesPtAboveTheLimitsAndBlendsPlBelow()
-        ' x = 0.121: Pt alone.
-        Near(New Complex(14.230255463007241, 26.803488960507615), New Material(1.21, 343, 10000, False).PropagationCoeficcient(1000))
+        ' x = 0.121: Pt alone, for the wavenumber and the impedance alike.
+        Dim Layer As New Material(1.21, 343, 10000, False)
+        Near(New Complex(14.230255463007241, 26.803488960507615), Layer.PropagationCoeficcient(1000))
+        Near(New Complex(525.1505729024312, -219.4206557323804), Layer.CaracteristicImpadance(1000))
         ' x = 0.01: the real part from Pl (below 0.04), the imaginary part still from Pt (not below 0.008).
         Near(New Complex(60.31394843810286, 63.058974572509186), New Material(1.21, 343, 121000, False).PropagationCoeficcient(1000))
     End Sub

@@ -67,7 +67,7 @@ Public Class Material
         Get
             ' For air the impedance is real and equals C0 * P0.
             If FlowResistivity = 0 Then Return New Complex(C0 * P0, 0)
-            Dim holder As SimpleMaterialPropertiesHolder = Materials.Porous.DelanyBazely(Freq, FlowResistivity)
+            Dim holder As SimpleMaterialPropertiesHolder = If(DelanyBazely, Materials.Porous.DelanyBazely(Freq, FlowResistivity), Materials.Porous.Mechel(Freq, FlowResistivity))
             Return holder.CharacteristicImpedance
         End Get
         Set(ByVal value As Complex)
