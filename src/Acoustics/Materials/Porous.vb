@@ -41,45 +41,41 @@ Module Porous
                     Optional ByVal rho As Double = 1.21, _
                     Optional ByVal c As Double = 340) As SimpleMaterialPropertiesHolder
         Dim x As Double
-        Dim realctions As SimpleMaterialPropertiesHolder
+        Dim Pt As SimpleMaterialPropertiesHolder
         x = rho * Frequency / (FlowResistivity)
         'Mechel's formulas
-        Dim rvalue As SimpleMaterialPropertiesHolder
+        Dim Pl As SimpleMaterialPropertiesHolder
         '******Pl*****
-        rvalue = New SimpleMaterialPropertiesHolder
-        rvalue.PropagationCoeficcient = New Complex(0, 2 * Math.PI * Frequency / c)
-        rvalue.PropagationCoeficcient *= Complex.Sqrt(New Complex(1, -Adiabat / (2 * Math.PI * x)))
-        rvalue.CharacteristicImpedance = New Complex(0, -rho * c ^ 2 / (2 * Math.PI * Frequency * Adiabat * Porousity))
-        rvalue.CharacteristicImpedance *= rvalue.PropagationCoeficcient
+        Pl = New SimpleMaterialPropertiesHolder
+        Pl.PropagationCoeficcient = New Complex(0, 2 * Math.PI * Frequency / c)
+        Pl.PropagationCoeficcient *= Complex.Sqrt(New Complex(1, -Adiabat / (2 * Math.PI * x)))
+        Pl.CharacteristicImpedance = New Complex(0, -rho * c ^ 2 / (2 * Math.PI * Frequency * Adiabat * Porousity))
+        Pl.CharacteristicImpedance *= Pl.PropagationCoeficcient
         'End Pl
         '*****Pt*****
-        realctions = New SimpleMaterialPropertiesHolder
-        realctions.PropagationCoeficcient = New Complex(0.2082 * (x ^ -0.6193), 1 + 0.1087 * (x ^ -0.6731))
-        realctions.PropagationCoeficcient *= New Complex(2 * Math.PI * Frequency / c, 0)
-        realctions.CharacteristicImpedance = New Complex(1 + 0.06082 * (x ^ -0.717), -0.1323 * (x ^ -0.6601))
-        realctions.CharacteristicImpedance *= rho * c
+        Pt = New SimpleMaterialPropertiesHolder
+        Pt.PropagationCoeficcient = New Complex(0.2082 * (x ^ -0.6193), 1 + 0.1087 * (x ^ -0.6731))
+        Pt.PropagationCoeficcient *= New Complex(2 * Math.PI * Frequency / c, 0)
+        Pt.CharacteristicImpedance = New Complex(1 + 0.06082 * (x ^ -0.717), -0.1323 * (x ^ -0.6601))
+        Pt.CharacteristicImpedance *= rho * c
         'End PT
         '*****Fusion*****
 
-        Dim rvalue2 As SimpleMaterialPropertiesHolder = New SimpleMaterialPropertiesHolder
-        ' From here rvalue2 and realctions are the same object, so the edits below change both.
-        rvalue2 = realctions
-
-        ' Every Elimit threshold is at most 0.04, so above it only the Pt values apply.
-        If x > 0.04 Then
-            Return rvalue2 'Mechel's formulas at Pt
+        Dim Elimit As New ElimitHolder
+        ' Every Elimit threshold is at most GammaReal, so above it only the Pt values apply.
+        If x > Elimit.GammaReal Then
+            Return Pt 'Mechel's formulas at Pt
         End If
 
         ' Each part switches to Pl separately. For example, at x = 0.01 the propagation real part
         ' and the impedance imaginary part come from Pl, and the other two parts stay Pt.
-        Dim Elimit As New ElimitHolder
-        If x < Elimit.GammaReal Then rvalue2.PropagationCoeficcient = New Complex(rvalue.PropagationCoeficcient.Real, rvalue2.PropagationCoeficcient.Imaginary)
-        If x < Elimit.GammaImg Then rvalue2.PropagationCoeficcient = New Complex(rvalue2.PropagationCoeficcient.Real, rvalue.PropagationCoeficcient.Imaginary)
+        If x < Elimit.GammaReal Then Pt.PropagationCoeficcient = New Complex(Pl.PropagationCoeficcient.Real, Pt.PropagationCoeficcient.Imaginary)
+        If x < Elimit.GammaImg Then Pt.PropagationCoeficcient = New Complex(Pt.PropagationCoeficcient.Real, Pl.PropagationCoeficcient.Imaginary)
 
-        If x < Elimit.Zreal Then rvalue2.CharacteristicImpedance = New Complex(rvalue.CharacteristicImpedance.Real, rvalue2.CharacteristicImpedance.Imaginary)
-        If x < Elimit.Zimg Then rvalue2.CharacteristicImpedance = New Complex(rvalue2.CharacteristicImpedance.Real, rvalue.CharacteristicImpedance.Imaginary)
+        If x < Elimit.Zreal Then Pt.CharacteristicImpedance = New Complex(Pl.CharacteristicImpedance.Real, Pt.CharacteristicImpedance.Imaginary)
+        If x < Elimit.Zimg Then Pt.CharacteristicImpedance = New Complex(Pt.CharacteristicImpedance.Real, Pl.CharacteristicImpedance.Imaginary)
 
-        Return rvalue2
+        Return Pt
     End Function
 
 End Module
