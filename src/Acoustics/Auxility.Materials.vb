@@ -67,8 +67,7 @@ Public Class Material
         Get
             ' For air the impedance is real and equals C0 * P0.
             If FlowResistivity = 0 Then Return New Complex(C0 * P0, 0)
-            Dim holder As SimpleMaterialPropertiesHolder = If(DelanyBazely, Materials.Porous.DelanyBazely(Freq, FlowResistivity), Materials.Porous.Mechel(Freq, FlowResistivity))
-            Return holder.CharacteristicImpedance
+            Return If(DelanyBazely, Materials.Porous.DelanyBazely(Freq, FlowResistivity), Materials.Porous.Mechel(Freq, FlowResistivity)).CharacteristicImpedance
         End Get
         Set(ByVal value As Complex)
             _CaracteristicImpadance = value
@@ -108,8 +107,7 @@ Public Class Material
 
         If a = 0 Then
             ' Zero radius returns 0 instead of dividing by 2ka = 0.
-            Dim cvalue As New Complex(0, 0)
-            Return cvalue
+            Return Complex.Zero
         End If
 
         'Calculation impedance

@@ -62,10 +62,8 @@ Public Class OctaveBand
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
         Dim rvalue As New OctaveBand
-        Dim tmp As Double
         For i = 0 To Count - 1
-            tmp = Item(Okt13(i).ToString)
-            rvalue.Item(i) = tmp
+            rvalue.Item(i) = Item(Okt13(i).ToString)
         Next
         Return rvalue
     End Function
